@@ -126,7 +126,7 @@ Public Class frmLhaPack
         End If
 
         ' This value is overwritten for each dropped entry below.
-        intInputFileAttribute = IO.File.GetAttributes("C:\")
+        intInputFileAttribute = IO.File.GetAttributes(pGetPath2GalratecAppExeRoute())
         intFolderCNT = 0
         strFile = CType(e.Data.GetData(DataFormats.FileDrop), String())
         '既存のリストボックスに追加
@@ -322,7 +322,7 @@ Public Class frmLhaPack
                     strMsg = "フォルダが存在しません."
                     MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
                 Else
-                    pOpenExploer(strPath)
+                    pOpenExplorer(strPath)
                 End If
             End If
         End If
@@ -449,7 +449,7 @@ Public Class frmLhaPack
             '
             If bolChkPDF Then
                 If strFileType = "PDF" Then
-                    Call pPPTConvPDF(strName)
+                    Call pPPTConvPDF(strName, Not bolAllRun)
                 End If
             End If
             '

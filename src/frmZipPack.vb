@@ -168,7 +168,7 @@ Public Class frmZipPack
             Exit Sub
         End If
         Dim intD As Integer = 0
-        Dim attr As IO.FileAttributes = IO.File.GetAttributes("C:\")
+        Dim attr As IO.FileAttributes = IO.File.GetAttributes(pGetPath2GalratecAppExeRoute())
 
         Dim fileName As String()
         fileName = CType(e.Data.GetData(DataFormats.FileDrop), String())
@@ -559,9 +559,10 @@ Public Class frmZipPack
         End If
         ' ＬＨＡの作成
         GetSaveArchiveSetting(strLhaFileName, eGetSave.eSave)
-        ' Windows paths ignore case, so the uppercased path still names the same temp file.
+        ' Only the archive's name is uppercased; the temp folder keeps its case, so the path still
+        ' names the same temp file where paths are case-sensitive.
         If ChkUpper.Checked = True Then
-            strFileLha = UCase(strFileLha)
+            strFileLha = pAdd_PathFile(strPathTemp, UCase(pGetFilePathName2FileName(strFileLha)))
         End If
         CmdCloseLog.Text = mMSG_LOGCLOSE
         LstLog.Visible = True
@@ -670,6 +671,7 @@ Public Class frmZipPack
                 bolDirectory = False
             End If
 
+            pAddListBoxItem(vbTab & "FileSize:" & Format(dblSize, "#,##0"), LstLog, False, False, True, False, True, False, True)
             ' Each item is added to the same archive file with its own command, so the archive
             ' grows one entry per pass through this loop.
             If rdoZip.Checked Then
@@ -694,7 +696,6 @@ Public Class frmZipPack
                     strCmd = " a -r1 -n1 """ & strFileLha & """ """ & strFile & """"
                 End If
 
-                pAddListBoxItem(vbTab & "FileSize:" & Format(dblSize, "#,##0"), LstLog, False, False, True, False, True, False, True)
                 pRetVal = pLha_FileName2LhaFile(IntPtr.Zero, strCmd, strRetval)
 
             End If

@@ -24,7 +24,7 @@ Public Class MessageBoxes
             If objForm.GetType().Name <> "MessageBoxForm" OrElse Not mSeen.Add(objForm) Then Continue For
             Texts.Add(CStr(objForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objForm)))
             Dim objButtons = objForm.Controls.OfType(Of Button)()
-            Dim objButton = If(objButtons.FirstOrDefault(Function(b) b.DialogResult = Answer), objButtons.First())
+            Dim objButton = If(objButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer.ToString()), objButtons.First())
             objButton.PerformClick()
         Next
     End Sub
@@ -118,8 +118,9 @@ Public MustInherit Class FormTest
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types a new archive name, sets the folders and drops the files, as a user does before 開始.</summary>
+    ''' <summary>Types a new archive name, sets the folders (the output folder chosen exists) and drops the files, as a user does before 開始.</summary>
     Protected Sub Prepare(strName As String, strOutput As String, ParamArray strPaths As String())
+        If strOutput <> "" Then Directory.CreateDirectory(strOutput)
         Ctl(Of ComboBox)("CmbLhaFile").Text = strName
         Ctl(Of TextBox)("TxtPathTemp").Text = Path.Combine(Work, "temp")
         Ctl(Of TextBox)("TxtPathPut").Text = strOutput

@@ -48,8 +48,8 @@ Module basComm
     ''' <summary>
     ''' 値を文字列にする. Nothing, DBNull のときは strDefault.
     ''' </summary>
-    Public Function pIn2String(ByVal objValue As Object, ByVal bolTrim As Boolean, ByVal strDefault As String,
-                               Optional ByVal bolOption As Boolean = False) As String
+    Public Function pIn2String(ByVal objValue As Object, ByVal bolOption1 As Boolean, ByVal strDefault As String,
+                               Optional ByVal bolOption2 As Boolean = False) As String
         If IsNull(objValue, False) Then Return strDefault
         Return objValue.ToString()
     End Function
@@ -178,8 +178,8 @@ Module basComm
     ''' <summary>
     ''' ファイルの作成日時
     ''' </summary>
-    Public Function pGetFileInfo(ByVal strFile As String, ByVal bolMsg As Boolean,
-                                 Optional ByVal bolOption As Boolean = False) As pinfFile
+    Public Function pGetFileInfo(ByVal strFile As String, ByVal bolOption1 As Boolean,
+                                 Optional ByVal bolOption2 As Boolean = False) As pinfFile
         Dim infFile As New pinfFile With {.retCode = eRetCode.failed}
         If File.Exists(strFile) Then
             infFile.DateCreate = File.GetCreationTime(strFile)

@@ -83,6 +83,7 @@ Module basFileForm
             ' ファイルを選択していたら、パスの選択結果を返す 
             pOpenFileDialog = objFileDialog.FileName
         End If
+        objFileDialog.Dispose()
 
     End Function
 

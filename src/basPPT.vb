@@ -162,6 +162,7 @@ Module basPPT
                 strMsgErr &= vbCrLf & " Step   : " & strStep
                 strMsgErr &= vbCrLf & " FileNm : " & strFileName
                 strMsgErr &= vbCrLf & "のエラーがありました."
+                rMsgErr = strMsgErr
 
                 If Not bolPutErrMsg Then
                 Else

@@ -35,7 +35,7 @@ Public Class frmLhaPack
                         If Not IsNull(CmbLhaFile.Text, True) Then
                             If CmbLhaFile.Text = mMSG_NEW Then
                             Else
-                                e.Handled = True
+                                e.SuppressKeyPress = True
                                 strBefore = CmbLhaFile.Text
                                 strMsg = "新規以外は、複写できません."
                                 MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
@@ -266,7 +266,11 @@ Public Class frmLhaPack
                     ' new one. The format file is rewritten, not removed.
                     LstFile.Items.Clear()
                     GetSaveArchiveSetting(strZipFile, eGetSave.eSave)
+                    ' Nothing remembers the deleted name, so neither the change handler nor the
+                    ' closing save adds it back.
+                    mPrevLhaFile = ""
                     CmbLhaFile.Items.Remove(strZipFile)
+                    CmbLhaFile.Text = ""
                     If LstLog.Visible Then
                         LstLog.Visible = False
                     End If
@@ -365,8 +369,12 @@ Public Class frmLhaPack
         Application.DoEvents()
 
         strPathTemp = Trim(TxtPathTemp.Text)
-        ' An empty temporary folder makes the run return without a message.
-        If strPathTemp = "" Then Exit Sub
+        ' An empty temporary folder makes the run return without a message, and clears the
+        ' busy text.
+        If strPathTemp = "" Then
+            lblMessage.Text = ""
+            Exit Sub
+        End If
         If Not IO.Directory.Exists(strPathTemp) Then
             pCreatePath(strPathTemp)
         End If
@@ -421,7 +429,7 @@ Public Class frmLhaPack
         CmdCloseLog.Text = mMSG_LOGCLOSE
         LstLog.Visible = True
         pAddListBoxItem("圧縮ファイル名:" & strLhaFileName, LstLog, True, False, True, False, False, False)
-        pAddListBoxItem("作成ログ:" & Format(Now, "yyyy/MM/dd hh:mm:ss"), LstLog, True, False, True, False, False, False)
+        pAddListBoxItem("作成ログ:" & Format(Now, "yyyy/MM/dd HH:mm:ss"), LstLog, True, False, True, False, False, False)
         LstCopy.Items.Clear()
         ' Only decides whether any entry is a folder. The attribute must equal Directory exactly,
         ' so a folder with any other attribute bit set is not counted.
@@ -467,7 +475,7 @@ Public Class frmLhaPack
                 If rdoZip.Checked Then
                     ' -j stores no folder names, matching the note on the form. Each file is added
                     ' to the same archive in its own call.
-                    strMsg = "-g -q -j " & strPathFileTemp & " """ & strName & """"
+                    strMsg = "-g -q -j """ & strPathFileTemp & """ """ & strName & """"
                     pRetVal = pZip32J(Me.Handle, strMsg, strErrMsg)
                 Else
                     If Not bolFolder Then
@@ -654,7 +662,7 @@ Public Class frmLhaPack
             objStreamWriter = New IO.StreamWriter(strFile)
             Try
                 objStreamWriter.WriteLine("------------------------------------------------------")
-                objStreamWriter.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd hh:mm:ss"))
+                objStreamWriter.WriteLine("# File Make Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
                 objStreamWriter.WriteLine("------------------------------------------------------")
                 objStreamWriter.Write(strKEY_PATH_TEMP & TxtPathTemp.Text & vbNewLine)
                 objStreamWriter.Write(strKEY_PATH_PUT & TxtPathPut.Text & vbNewLine)
@@ -912,6 +920,12 @@ Public Class frmLhaPack
 
     Private Sub CmdStartAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdStartAll.Click
         Dim strMsg As String
+        ' As for a single run, one shared folder would delete each fresh archive before its copy.
+        If TxtPathPut.Text = TxtPathTemp.Text Then
+            strMsg = "複写先と一時保管先が同じです."
+            MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
+            Exit Sub
+        End If
         strMsg = "定義されているすべての圧縮処理を実行します."
         mRetval = MsgBox(strMsg, MsgBoxStyle.YesNo + MsgBoxStyle.Question, "確認")
         If mRetval = MsgBoxResult.Yes Then
@@ -941,8 +955,9 @@ Public Class frmLhaPack
             End If
         Next
         ' The list still holds the last archive's files while no name is selected, so it is
-        ' cleared.
+        ' cleared, and no archive is remembered as shown, so the next choice saves nothing.
         LstFile.Items.Clear()
+        mPrevLhaFile = ""
         If LstLog.Visible Then
             LstLog.Focus()
         End If

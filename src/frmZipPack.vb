@@ -62,7 +62,7 @@ Public Class frmZipPack
                         If IsNull(CmbLhaFile.Text, True) = False Then
                             If CmbLhaFile.Text = mMSG_NEW Then
                             Else
-                                e.Handled = True
+                                e.SuppressKeyPress = True
                                 Dim strValue As String = CmbLhaFile.Text
                                 Dim strMsg As String = "新規以外は、複写できません."
                                 MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
@@ -313,7 +313,11 @@ Public Class frmZipPack
             If mRetval = Windows.Forms.DialogResult.Yes Then
                 LstFile.Items.Clear()
                 GetSaveArchiveSetting(strLha, eGetSave.eSave)
+                ' Nothing remembers the deleted name, so neither the change handler nor the
+                ' closing save adds it back.
+                mPrevLhaFile = ""
                 CmbLhaFile.Items.Remove(strLha)
+                CmbLhaFile.Text = ""
                 If LstLog.Visible = True Then
                     LstLog.Visible = False
                 End If
@@ -400,6 +404,11 @@ Public Class frmZipPack
     End Sub
 
     Private Sub CmdStartAll_Click(sender As Object, e As EventArgs) Handles CmdStartAll.Click
+        ' As for a single run, one shared folder would delete each fresh archive before its copy.
+        If TxtPathPut.Text = TxtPathTemp.Text Then
+            MsgBox("複写先と一時保管先が同じです.", MsgBoxStyle.Critical, "確認")
+            Exit Sub
+        End If
         Dim strMsg As String = "定義されているすべての圧縮処理を実行します."
         mRetval = MsgBox(strMsg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "確認")
         If mRetval = Windows.Forms.DialogResult.Yes Then
@@ -494,6 +503,7 @@ Public Class frmZipPack
         ' An empty temp path ends the run before anything is compressed.
         If strPathTemp = "" Then
             '一時パスが空なので...
+            pShowMessageLabel(Me, lblMessage, False, "", 3)
             Exit Sub
         End If
         If IO.Directory.Exists(strPathTemp) = False Then
@@ -568,7 +578,7 @@ Public Class frmZipPack
         LstLog.Visible = True
         pAddListBoxItem("----------------------------------------------------------", LstLog, True, False, True, False, False, False, True)
         pAddListBoxItem("圧縮ファイル名:" & strLhaFileName, LstLog, True, False, True, False, False, False, True)
-        pAddListBoxItem("作成ログ:" & Format(Now(), "yyyy/MM/dd hh:mm:ss"), LstLog, True, False, True, False, False, False, True)
+        pAddListBoxItem("作成ログ:" & Format(Now(), "yyyy/MM/dd HH:mm:ss"), LstLog, True, False, True, False, False, False, True)
         LstCopy.Items.Clear()
 
         ' 全体を圧縮...
@@ -684,16 +694,20 @@ Public Class frmZipPack
                     strTargetPath = pGetFilePathName2PathNameNet(strFile)
                     System.IO.Directory.SetCurrentDirectory(strTargetPath)
                     strFile = pGetFilePathName2FileNameNet(strFile)
-                    strCmd = "-g -q -r " & strFileLha & " """ & strFile & """"
+                    strCmd = "-g -q -r """ & strFileLha & """ """ & strFile & """"
                 Else
-                    strCmd = "-g -q -j " & strFileLha & " """ & strFile & """"
+                    strCmd = "-g -q -j """ & strFileLha & """ """ & strFile & """"
                 End If
 
                 pRetVal = pZip32J(Me.Handle, strCmd, strRetval)
             Else
                 'Lha形式の場合の処理
+                ' A folder is not handed to LHA: its command is left empty, so the call fails and
+                ' the folder is skipped instead of the previous item's command running again.
                 If Not bolDirectory Then
                     strCmd = " a -r1 -n1 """ & strFileLha & """ """ & strFile & """"
+                Else
+                    strCmd = ""
                 End If
 
                 pRetVal = pLha_FileName2LhaFile(IntPtr.Zero, strCmd, strRetval)
@@ -747,11 +761,11 @@ Public Class frmZipPack
 
                         ' If the old output file cannot be deleted, bolErr skips the copy and the
                         ' old archive stays in place.
-                        pRetVal = pFileChkDelete(strFileLzhName, strMsg)
+                        pRetVal = pFileChkDelete(strFileLzhName, strRetval)
                         If pRetVal = eRetCode.failed Then
                             bolErr = True
                             strMsg = "複写先の圧縮ファイル削除に失敗しました."
-                            strMsg = strMsg & vbCrLf & " " & strMsg
+                            strMsg = strMsg & vbCrLf & " " & strRetval
                             strMsg = strMsg & vbCrLf & "Delete file:" & strFileLzhName
                             strMsg = strMsg & vbCrLf & "のエラーがありました."
                             pAddListBoxItem(strMsg, LstLog, False, False, True, False, True, False, True)
@@ -923,7 +937,7 @@ Public Class frmZipPack
             ' ログデータ
             Try
                 objWriter.WriteLine("------------------------------------------------------")
-                objWriter.WriteLine("# File Make Date:" & Format(Now(), "yyyy/MM/dd hh:mm:ss"))
+                objWriter.WriteLine("# File Make Date:" & Format(Now(), "yyyy/MM/dd HH:mm:ss"))
                 objWriter.WriteLine("------------------------------------------------------")
 
                 objWriter.Write("PATH_TEMP:" & TxtPathTemp.Text & vbCrLf)
@@ -1269,6 +1283,8 @@ Public Class frmZipPack
 
         ' リストをクリアする
         LstFile.Items.Clear()
+        ' No archive is remembered as shown, so the next choice saves nothing over it.
+        mPrevLhaFile = ""
         If LstLog.Visible = True Then
             ' ログを開いているとき
             LstLog.Focus()

@@ -98,6 +98,7 @@ Public Class DefinitionTests
         objCombo.Text = "ALPHA"
         Raise(Form, "OnKeyDown", objPaste)
         Assert.True(objPaste.Handled)
+        Assert.True(objPaste.SuppressKeyPress)
         Assert.Equal("ALPHA", objCombo.Text)
         Assert.Equal({"新規以外は、複写できません."}, Dialogs.Texts)
     End Sub

@@ -62,7 +62,7 @@ Public Class PackTests
         Assert.Equal({"PACK1.ZIP"}, OutputFiles())
         Assert.Equal({"a.txt", "b.txt"}, ZipEntries(Path.Combine(Output, "PACK1.ZIP")))
         Assert.Equal("sub/b.txt", ZipText(Path.Combine(Output, "PACK1.ZIP"), "b.txt"))
-        Assert.Empty(Directory.GetFiles(Path.Combine(Work, "temp")))
+        Assert.Empty(Directory.GetFiles(Path.Combine(Work, "temp dir")))
         Assert.Contains(vbTab & strA, Log)
         Assert.Contains(vbTab & "FileSize:9", Log)
         Assert.DoesNotContain(vbTab & strGone, Log)
@@ -89,7 +89,7 @@ Public Class PackTests
 
         Click("CmdStart")
 
-        Assert.Equal({"a.txt"}, ZipEntries(Path.Combine(Work, "temp", "PACK3.ZIP")))
+        Assert.Equal({"a.txt"}, ZipEntries(Path.Combine(Work, "temp dir", "PACK3.ZIP")))
     End Sub
 
     <Fact>
@@ -97,14 +97,14 @@ Public Class PackTests
         NoPowerPoint()
         Prepare("BAD:NAME", Output, MakeFile("a.txt"))
         Click("CmdStart")
-        Ctl(Of TextBox)("TxtPathPut").Text = Path.Combine(Work, "temp")
+        Ctl(Of TextBox)("TxtPathPut").Text = Path.Combine(Work, "temp dir")
         Ctl(Of ComboBox)("CmbLhaFile").Text = "GOOD"
         Click("CmdStart")
         Ctl(Of ListBox)("LstFile").Items.Clear()
         Click("CmdStart")
 
         Assert.Equal({"圧縮ファイル名に禁止文字が含まれています.", "複写先と一時保管先が同じです.", "圧縮するファイルが未設定です."}, Dialogs.Texts)
-        Assert.False(Directory.Exists(Path.Combine(Work, "temp")))
+        Assert.False(Directory.Exists(Path.Combine(Work, "temp dir")))
         Assert.Empty(Directory.GetFiles(Output))
     End Sub
 
@@ -141,13 +141,18 @@ Public Class PackTests
 
     <Fact>
     Public Sub StartAllPacksEverySavedDefinitionWithItsOwnTypeAndList()
+        Dim strA = MakeFile("a.txt")
         NoPowerPoint()
-        Prepare("alpha", Output, MakeFile("a.txt"))
+        Prepare("alpha", Output, strA)
         Click("CmdAddnew")
         Prepare("beta", Output, MakeFile("b.txt"))
         Ctl(Of RadioButton)("rdoLha").Checked = True
         Click("CmdAddnew")
         Ctl(Of CheckBox)("ChkUpper").Checked = True
+        Ctl(Of TextBox)("TxtPathPut").Text = Ctl(Of TextBox)("TxtPathTemp").Text
+        Click("CmdStartAll")
+        Ctl(Of TextBox)("TxtPathPut").Text = Output
+        Choose("alpha")
         Dim strTitles As New List(Of String)
         AddHandler Form.TextChanged, Sub() strTitles.Add(Form.Text)
 
@@ -160,7 +165,14 @@ Public Class PackTests
         Assert.StartsWith("garvoDex ver:", Form.Text)
         Assert.Equal("", Ctl(Of ComboBox)("CmbLhaFile").Text)
         Assert.Empty(Files)
-        Assert.Equal({"定義されているすべての圧縮処理を実行します."}, Dialogs.Texts)
+        Assert.Equal({"複写先と一時保管先が同じです.", "定義されているすべての圧縮処理を実行します."}, Dialogs.Texts)
+
+        ' Choosing with the keyboard after the run saves nothing over the archive shown before it.
+        Ctl(Of ComboBox)("CmbLhaFile").SelectedItem = "beta"
+        Application.DoEvents()
+        Choose("alpha")
+        Assert.Equal({strA}, Files)
+        Assert.True(Ctl(Of RadioButton)("rdoZip").Checked)
     End Sub
 
     <Fact>

@@ -118,11 +118,11 @@ Public MustInherit Class FormTest
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Types a new archive name, sets the folders (the output folder chosen exists) and drops the files, as a user does before 開始.</summary>
+    ''' <summary>Types a new archive name, sets the folders (the output folder chosen exists) and drops the files, as a user does before 開始. The temporary folder's name holds a space.</summary>
     Protected Sub Prepare(strName As String, strOutput As String, ParamArray strPaths As String())
         If strOutput <> "" Then Directory.CreateDirectory(strOutput)
         Ctl(Of ComboBox)("CmbLhaFile").Text = strName
-        Ctl(Of TextBox)("TxtPathTemp").Text = Path.Combine(Work, "temp")
+        Ctl(Of TextBox)("TxtPathTemp").Text = Path.Combine(Work, "temp dir")
         Ctl(Of TextBox)("TxtPathPut").Text = strOutput
         Drop(strPaths)
     End Sub

@@ -36,7 +36,7 @@ Public Class frmZipPack
     ''' Saves form layout, then global settings, then the archive name list. The current archive's
     ''' file list is written only on selection change, Add, Delete and runs.
     ''' </summary>
-    Private Sub frmLhaPack_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmZipPack_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If mbolDouble Then Exit Sub
 
         pGetSaveFormSetting(eGetSave.eSave, Me, False, False, True, False, False, False, False, False)
@@ -48,7 +48,7 @@ Public Class frmZipPack
     ''' <summary>
     ''' Fires for the combo box only because KeyPreview is set in Load.
     ''' </summary>
-    Private Sub frmLhaPack_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmZipPack_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
 
         Select Case e.KeyCode
             Case Keys.V
@@ -76,7 +76,7 @@ Public Class frmZipPack
         End Select
     End Sub
 
-    Private Sub frmLhaPack_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmZipPack_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim processes() As System.Diagnostics.Process
         processes = System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName)
         ' The rest of Load still runs after Exit is requested; mbolDouble is what keeps this

@@ -228,17 +228,17 @@ Public Class frmZipPack
     End Sub
 
     Private Sub CmdRefTemp_Click(sender As Object, e As EventArgs) Handles CmdRefTemp.Click
-        Dim mstrPath = pOpenFolderDialog("フォルダを選択して下さい.", "", True)
-        If mstrPath <> "" Then
-            TxtPathTemp.Text = mstrPath
+        Dim strFolder = pOpenFolderDialog("フォルダを選択して下さい.", "", True)
+        If strFolder <> "" Then
+            TxtPathTemp.Text = strFolder
         End If
         LstFile.Focus()
     End Sub
 
     Private Sub CmdRefPut_Click(sender As Object, e As EventArgs) Handles CmdRefPut.Click
-        Dim mstrPath = pOpenFolderDialog("フォルダを選択して下さい.", "", True)
-        If mstrPath <> "" Then
-            TxtPathPut.Text = mstrPath
+        Dim strFolder = pOpenFolderDialog("フォルダを選択して下さい.", "", True)
+        If strFolder <> "" Then
+            TxtPathPut.Text = strFolder
         End If
         LstFile.Focus()
     End Sub
@@ -487,9 +487,8 @@ Public Class frmZipPack
         Dim bolFolderOK As Boolean = False
 
         ' Checkbox states are read once, so changes made during a run do not affect it.
-        Dim chkPDF As Boolean = ChkPDFConvert.Checked, chkPDFCopy As Boolean = Me.ChkPDFCopy.Checked
-        Dim chkPPT As Boolean = Me.ChkPPt.Checked
-        Dim chkRDOZip As Boolean = rdoLha.Checked
+        Dim bolChkPDF As Boolean = ChkPDFConvert.Checked, bolChkPDFCopy As Boolean = ChkPDFCopy.Checked
+        Dim bolChkPPT As Boolean = ChkPPt.Checked
 
         ' コマンドコントロールON/OFF
         pShowMessageLabel(Me, lblMessage, True, "圧縮中...", 3)
@@ -614,7 +613,7 @@ Public Class frmZipPack
             strExt = UCase(pGetFileName2ExtendName(strFile))
             strFileTemp = pGetFileName2NoExtend(strFileTemp)
 
-            If chkPDF Then
+            If bolChkPDF Then
                 ' PDFファイルが指定されたとき、PowerPointをチェックするとき
                 If strExt = "PDF" Then
                     ' ファイル名をPDFに変換
@@ -629,7 +628,7 @@ Public Class frmZipPack
 
             ' A PowerPoint entry is replaced by its PDF only when the PDF exists after conversion;
             ' otherwise the original file is compressed.
-            If chkPPT Then
+            If bolChkPPT Then
                 ' ファイルをパワーポイントに変換してＰＰＴ
                 If strExt = "PPT" Or strExt = "PPTX" Then
                     ' ファイル名をPDFに変換
@@ -656,7 +655,7 @@ Public Class frmZipPack
 
             ' The file is copied straight into the output folder under its own name; strHisDateStr
             ' is reused here as that target path.
-            If chkPDFCopy Then
+            If bolChkPDFCopy Then
                 If strExt = "PDF" Or strExt = "PPT" Or strExt = "PPTX" Then
                     ' PDFファイルの場合、保管先へコピー
                     strHisDateStr = pGetFilePathName2FileName(strFile)
@@ -843,9 +842,8 @@ Public Class frmZipPack
         Dim strFileName As String
         Dim strReadText As String
         Dim intLength As Integer = 0
-        Dim sngValue As Double = 0
-        Dim vWk_Version As String
-        Dim strHistory As String = ""
+        Dim strKey As String
+        Dim strKeyData As String = ""
         Dim bolChecked As Boolean = False
 
         'フォルダ生成
@@ -875,22 +873,22 @@ Public Class frmZipPack
                         intLength = InStr(strReadText, mKEY_KUGI)
 
                         If intLength > 0 Then
-                            vWk_Version = Mid(strReadText, 1, intLength)
-                            strHistory = Mid(strReadText, intLength + 1)
+                            strKey = Mid(strReadText, 1, intLength)
+                            strKeyData = Mid(strReadText, intLength + 1)
                             ' Only "True" in any case counts as checked, which matches what
                             ' Boolean.ToString writes on save.
-                            If UCase(strHistory) = "TRUE" Then
+                            If UCase(strKeyData) = "TRUE" Then
                                 bolChecked = True
                             Else
                                 bolChecked = False
                             End If
                             ' Header lines such as "# File Make Date:..." split into keys that
                             ' match no case and are ignored.
-                            Select Case vWk_Version
+                            Select Case strKey
                                 Case "PATH_TEMP:"
-                                    TxtPathTemp.Text = strHistory
+                                    TxtPathTemp.Text = strKeyData
                                 Case "PATH_PUT:"
-                                    TxtPathPut.Text = strHistory
+                                    TxtPathPut.Text = strKeyData
                                 Case "PATH_UPPER:"
                                     ChkUpper.Checked = bolChecked
                                 Case "HISTORY:"
@@ -902,9 +900,9 @@ Public Class frmZipPack
                                 Case "CHK_PPTCONV:"
                                     ChkPPt.Checked = bolChecked
                                 Case "TXT_URL:"
-                                    txtURL.Text = strHistory
+                                    txtURL.Text = strKeyData
                                 Case "TXT_URL2:"
-                                    txtURL2.Text = strHistory
+                                    txtURL2.Text = strKeyData
                             End Select
                         End If
                     End If
@@ -965,12 +963,11 @@ Public Class frmZipPack
     ''' pGetPath2GalratecAppExeRoute, and the file list is read or saved along with them.
     ''' </summary>
     Private Sub GetSaveArchiveSetting(strArchiveName As String, bolGet As eGetSave)
-        Dim strDirName As String = pGetPath2GalratecAppExeRoute(), strFileName As String = "", strRecord As String = ""
+        Dim strDirName As String = pGetPath2GalratecAppExeRoute(), strFileName As String = ""
         Dim strReadText As String
         Dim intLength As Integer = 0
-        Dim sngValue As Double = 0
-        Dim vWk_Version As String
-        Dim strHistory As String = ""
+        Dim strKey As String
+        Dim strKeyData As String = ""
         Dim bolChecked As Boolean = False
 
         strFileName = pAdd_PathFile(strDirName, strArchiveName & ".ini")
@@ -1001,21 +998,21 @@ Public Class frmZipPack
                     intLength = InStr(strReadText, mKEY_KUGI)
 
                     If intLength > 0 Then
-                        vWk_Version = Mid(strReadText, 1, intLength)
-                        strHistory = Mid(strReadText, intLength + 1)
-                        If UCase(strHistory) = "TRUE" Then
+                        strKey = Mid(strReadText, 1, intLength)
+                        strKeyData = Mid(strReadText, intLength + 1)
+                        If UCase(strKeyData) = "TRUE" Then
                             bolChecked = True
                         Else
                             bolChecked = False
                         End If
 
-                        If vWk_Version = "TYPE_ZIP:" Then
+                        If strKey = "TYPE_ZIP:" Then
                             rdoZip.Checked = bolChecked
                             rdoLha.Checked = Not bolChecked
-                        ElseIf vWk_Version = "TYPE_LHA:" Then
+                        ElseIf strKey = "TYPE_LHA:" Then
                             rdoLha.Checked = bolChecked
                             rdoZip.Checked = Not bolChecked
-                        ElseIf vWk_Version = "ZIP_FOLDER:" Then
+                        ElseIf strKey = "ZIP_FOLDER:" Then
                             chkFolderOK.Checked = bolChecked
                         End If
                     End If
@@ -1039,15 +1036,15 @@ Public Class frmZipPack
 
             Try
                 ' 書き込み開始
-                Dim obj追加用の保存データ = New System.IO.StreamWriter(strFileName) 'ファイルを開く
+                Dim objWriter = New System.IO.StreamWriter(strFileName) 'ファイルを開く
 
-                obj追加用の保存データ.WriteLine("------------------------------------------------------")
-                obj追加用の保存データ.WriteLine("# File Make Date:" & Format(Now(), "yyyy/MM/dd HH:mm:ss"))
-                obj追加用の保存データ.WriteLine("------------------------------------------------------")
-                obj追加用の保存データ.WriteLine("TYPE_ZIP:" & rdoZip.Checked.ToString())
-                obj追加用の保存データ.WriteLine("TYPE_LHA:" & rdoLha.Checked.ToString())
-                obj追加用の保存データ.WriteLine("ZIP_FOLDER:" & chkFolderOK.Checked.ToString())
-                obj追加用の保存データ.Close()
+                objWriter.WriteLine("------------------------------------------------------")
+                objWriter.WriteLine("# File Make Date:" & Format(Now(), "yyyy/MM/dd HH:mm:ss"))
+                objWriter.WriteLine("------------------------------------------------------")
+                objWriter.WriteLine("TYPE_ZIP:" & rdoZip.Checked.ToString())
+                objWriter.WriteLine("TYPE_LHA:" & rdoLha.Checked.ToString())
+                objWriter.WriteLine("ZIP_FOLDER:" & chkFolderOK.Checked.ToString())
+                objWriter.Close()
 
             Catch ex As Exception
             End Try

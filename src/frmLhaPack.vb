@@ -99,7 +99,7 @@ Public Class frmLhaPack
         End If
         ' A single run always uses the upper-cased name, so settings and list files are written
         ' under that name. ChkUpper only changes the temp path inside LhaFile.
-        strFileName = UCase(New String(CmbLhaFile.Text.ToCharArray))
+        strFileName = UCase(CmbLhaFile.Text)
         LhaFile(strFileName)
     End Sub
 
@@ -583,7 +583,6 @@ Public Class frmLhaPack
         Dim strData As String
         Dim strKey As String
         Dim intPoint As Integer = 0
-        Dim dbl_fileLen As Double = 0
         Dim strKeyData As String = ""
         Dim bolWork As Boolean = False
         Const strKEY_PATH_TEMP As String = "PATH_TEMP" & mKEY_KUGI
@@ -688,7 +687,6 @@ Public Class frmLhaPack
         Dim strData As String = ""
         Dim strKey As String
         Dim intPoint As Integer = 0
-        Dim dbl_fileLen As Double = 0
         Dim strKeyData As String = ""
         Dim bolWork As Boolean = False
         Const strKEY_TYPE_ZIP As String = "TYPE_ZIP" & mKEY_KUGI

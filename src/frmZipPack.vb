@@ -142,7 +142,7 @@ Public Class frmZipPack
 
         ' The name is always uppercased here, whatever ChkUpper says, so the .ini, list and
         ' archive names for single runs are upper case.
-        Dim strLhaFileName As String = UCase(New String(CmbLhaFile.Text.ToCharArray))
+        Dim strLhaFileName As String = UCase(CmbLhaFile.Text)
 
         ZipFile(strLhaFileName, False)
 

@@ -47,7 +47,7 @@ Module basLha
 
 
     ''' <summary>
-    ''' LhaApp32を利用したファイルの一括圧縮
+    ''' UNLHA32.DLLを利用したファイルの一括圧縮
     ''' </summary>
     ''' <param name="whdc"></param>
     ''' <param name="strComm"></param>
@@ -61,18 +61,18 @@ Module basLha
         'とりあえず失敗で初期化
         pLha_FileName2LhaFile = eRetCode.failed
         '局所宣言
-        Dim intPtrMyBufLen As IntPtr = Len(rPutStr)
+        Dim intMyBufLen As Integer = Len(rPutStr)
 
         ' An omitted or empty rPutStr gives a 2048-character buffer. A caller may instead pass a
         ' string whose length sets the size; for example, Space(4096) gives 4096.
-        If intPtrMyBufLen = 0 Then
-            intPtrMyBufLen = 2048
+        If intMyBufLen = 0 Then
+            intMyBufLen = 2048
         End If
 
         ' rPutStr is replaced by a space-filled buffer of exactly the length passed as nSize, so
         ' the DLL never gets a size larger than the string. The caller's value is overwritten even
         ' when the call fails.
-        rPutStr = Space(intPtrMyBufLen)
+        rPutStr = Space(intMyBufLen)
 
         ' A blank or whitespace-only command skips the DLL call. The result stays failed and
         ' rPutStr stays all spaces.
@@ -84,7 +84,7 @@ Module basLha
             Try
                 ' The raw return code is kept only in this module's private Integer mRetVal.
                 ' Callers see just ok or failed.
-                mRetVal = Unlha(whdc, strComm, rPutStr, intPtrMyBufLen)
+                mRetVal = Unlha(whdc, strComm, rPutStr, intMyBufLen)
                 '正常終了時0を返すため、0で戻っているか確認
                 If mRetVal = 0 Then
                     'LHAの戻り値がある場合
@@ -309,7 +309,7 @@ Module basLha
     End Function
 
     '------------------------------------------------------------------------------------
-    'basLha32.dllから
+    'UNLHA32.DLLから
     '------------------------------------------------------------------------------------
     'エラーコードリスト
     Public Const ERROR_DISK_SPACE As Long = 32773&
@@ -404,7 +404,7 @@ Module basLha
     ''' </summary>
     Public Const ERROR_HDR_EXPLOIT As Long = 32845&
 
-    'basLha32.dllから
+    'UNLHA32.DLLから
     '------------------------------------------------------------------------------------
 
     Private mRetVal As Integer = 0

@@ -18,7 +18,7 @@ Module basFileForm
 
         '局所宣言
         Dim objFileDialog As New OpenFileDialog     'OpenFileDialogクラス 
-        Dim strMeg As String = ""
+        Dim strFilter As String = ""
         ' The list is comma separated without dots. For example, "jpg,png" gives two entries. The
         ' split runs before the empty case is tested, and that case then ignores the result.
         Dim strFileWork() As String = strFileExtend.Split(",")
@@ -56,13 +56,13 @@ Module basFileForm
                 ' example, "jpg,png" gives "*.jpg;*.png" as both label and pattern.
                 For lngX = 0 To strFileWork.Length - 1
                     If lngX = 0 Then
-                        strMeg = "*." & strFileWork(lngX)
+                        strFilter = "*." & strFileWork(lngX)
                     Else
-                        strMeg &= ";*." & strFileWork(lngX)
+                        strFilter &= ";*." & strFileWork(lngX)
                     End If
                 Next
                 objFileDialog.Filter =
-                         "指定の拡張子(" & strMeg & ")|" & strMeg
+                         "指定の拡張子(" & strFilter & ")|" & strFilter
             End If
         End If
         ' フィルタの検索インデックスを設定する 
